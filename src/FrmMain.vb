@@ -523,7 +523,7 @@ Public Class FrmMain
     End Sub
 
     ''' <summary>
-    ''' Merging is enabled only if the target load succeeds, since that result is applied last.
+    ''' Merging is enabled only if both loads succeed.
     ''' </summary>
     Sub loadFiles()
 
@@ -535,11 +535,9 @@ Public Class FrmMain
         End If
 
         If Not LoadPosDest(TxbPosDest.Text) Then
-            ErrorProvSource.SetError(TxbPosDest, stErrProvDest)
+            ErrorProvDest.SetError(TxbPosDest, stErrProvDest)
             BtnMerge.Enabled = False
             Exit Sub
-        Else
-            BtnMerge.Enabled = True
         End If
 
     End Sub
