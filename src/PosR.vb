@@ -557,7 +557,7 @@ Module PosR
 
             'ROWS
             DgvPosB.RowTemplate.ReadOnly = True
-            DgvPosB.RowTemplate.Height = 15
+            DgvPosB.RowTemplate.Height = 18
             DgvPosB.RowTemplate.Resizable = DataGridViewTriState.False
 
             '' COLUMN HEADER

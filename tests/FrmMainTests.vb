@@ -26,6 +26,20 @@ Public Class FrmMainTests
         Return grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value) + "," + CStr(r.Cells("Rec").Value)).ToArray()
     End Function
 
+    ''' <summary>Draws the grid and looks for dark text in its first cell.</summary>
+    Private Shared Function ShowsText(ByVal grid As DataGridView) As Boolean
+        Dim cell As Drawing.Rectangle = grid.GetCellDisplayRectangle(0, 0, False)
+        Using picture As New Drawing.Bitmap(grid.Width, grid.Height)
+            grid.DrawToBitmap(picture, New Drawing.Rectangle(0, 0, grid.Width, grid.Height))
+            For x As Integer = cell.Left To cell.Right - 1
+                For y As Integer = cell.Top To cell.Bottom - 1
+                    If picture.GetPixel(x, y).GetBrightness() < 0.3 Then Return True
+                Next
+            Next
+        End Using
+        Return False
+    End Function
+
     Private Shared Sub Check(ByVal list As CheckedListBox, ByVal item As String)
         list.SetItemChecked(list.Items.IndexOf(item), True)
     End Sub
@@ -102,6 +116,7 @@ Public Class FrmMainTests
             Assert.Equal({"00001,25"}, Rows(form.DGVSourcePlus))
             form.ChkListDest.SelectedItem = "PLUs - 2 Registros"
             Assert.Equal({"00008,22", "00009,19"}, Rows(form.DGVDestPlus))
+            Assert.True(ShowsText(form.DGVDestPlus), "no text drawn in the grid's first cell")
         End Using
     End Sub
 
