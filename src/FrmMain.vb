@@ -735,11 +735,11 @@ Public Class FrmMain
     End Sub
 
     ''' <summary>
-    ''' The grid is chosen by the label prefix written in LoadPosSource. Any other label clears the
-    ''' grid.
+    ''' The grid is chosen by the label prefix written in LoadPosSource. Any other label, or none,
+    ''' clears the grid.
     ''' </summary>
     Private Sub ChkListSource_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ChkListSource.SelectedIndexChanged
-        Dim sl As String = ChkListSource.SelectedItem.ToString
+        Dim sl As String = If(ChkListSource.SelectedItem, "").ToString
 
 
         Select Case True
@@ -763,7 +763,7 @@ Public Class FrmMain
 
     Private Sub ChkListDest_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ChkListDest.SelectedIndexChanged
 
-        Dim sl As String = ChkListDest.SelectedItem.ToString
+        Dim sl As String = If(ChkListDest.SelectedItem, "").ToString
 
         Select Case True
             Case sl.StartsWith("PLU")

@@ -439,7 +439,7 @@ Module PosR
     End Function
 
     ''' <summary>
-    ''' Returns the index of the first clear bit across records 2 to 16, each read as 2048 bits. The
+    ''' Returns the index of the first clear bit across records 2 to 17, each read as 2048 bits. The
     ''' result is -1 when every bit is set and -2 on any error.
     ''' </summary>
     Function get1stEmptyRec(ByVal strFilePath As String)
@@ -450,7 +450,7 @@ Module PosR
             ' File number 2 and record length 256 are fixed. If number 2 is already open, FileOpen
             ' throws and -2 comes back.
             FileOpen(2, strFilePath, OpenMode.Random, OpenAccess.Default, OpenShare.Default, 256)
-            For i As Integer = 2 To 16
+            For i As Integer = 2 To 17
                 FileGet(2, strGet, i)
                 strRecHex = BytesToString(strGet.POSbytes)
                 ' Bits are concatenated in record order, so index n lies in record 2 + n \ 2048 at
@@ -461,6 +461,7 @@ Module PosR
             intcounter = strCompiledHex.IndexOf("0")
             Return intcounter
         Catch
+            FileClose(2)
             Return -2
         End Try
     End Function

@@ -117,6 +117,11 @@ Public Class FrmMainTests
             form.ChkListDest.SelectedItem = "PLUs - 2 Registros"
             Assert.Equal({"00008,22", "00009,19"}, Rows(form.DGVDestPlus))
             Assert.True(ShowsText(form.DGVDestPlus), "no text drawn in the grid's first cell")
+            ' No kind selected, as when a reload clears the lists, empties both grids.
+            form.ChkListSource.SelectedIndex = -1
+            form.ChkListDest.SelectedIndex = -1
+            Assert.Null(form.DGVSourcePlus.DataSource)
+            Assert.Null(form.DGVDestPlus.DataSource)
         End Using
     End Sub
 
@@ -141,6 +146,12 @@ Public Class FrmMainTests
             Dim records As Long = New FileInfo(target).Length \ 256
             Assert.Equal(28L, records)
             Assert.Equal(records, CLng(PosR.countRegsPOSR(target)))
+            Assert.Equal(records, CLng(PosR.get1stEmptyRec(target)))
+            ' A file too short for the map fails, and leaves the next call able to open its file.
+            Dim shortFile As String = Path.Combine(folder, "short")
+            File.WriteAllBytes(shortFile, New Byte(255) {})
+            Assert.Equal(-2, PosR.get1stEmptyRec(shortFile))
+            Assert.Equal(-2, PosR.get1stEmptyRec(folder))
             Assert.Equal(records, CLng(PosR.get1stEmptyRec(target)))
             Assert.Equal({"POS-B", "POS-B.xxx"}, Directory.GetFiles(Path.GetDirectoryName(target)).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f).ToArray())
         End Using
