@@ -112,20 +112,20 @@ Public Class FrmMain
                 Dim strPOSline As String = ""
                 ' Each byte becomes two uppercase hex digits with no separator. For example, bytes
                 ' 0A FF become "0AFF", so 512 characters hold one 256-byte record.
-                Dim debuline As String = String.Join(strPOSline, File.ReadAllBytes(strPOS).Select(Function(b) b.ToString("X2")).ToArray())
+                Dim strPOSHex As String = String.Join(strPOSline, File.ReadAllBytes(strPOS).Select(Function(b) b.ToString("X2")).ToArray())
 
                 Dim stRecSize As Integer = 512
                 Dim counti As Integer
 
                 ' The upper bound is (characters - 1) \ 512. A 1024-byte file gives 2048
                 ' characters, bound 3, and four slots.
-                ReDim PosR.POSRSourceArray((Len(debuline) - 1) \ stRecSize)
+                ReDim PosR.POSRSourceArray((Len(strPOSHex) - 1) \ stRecSize)
 
                 ' The file length must be a whole number of 256-byte records. Otherwise the last
                 ' Substring runs past the end, throws, and the load reports failure.
-                For ctPos As Integer = 1 To Len(debuline) Step stRecSize
+                For ctPos As Integer = 1 To Len(strPOSHex) Step stRecSize
                     ' ctPos is 1-based to match Len, while Substring is 0-based.
-                    PosR.POSRSourceArray(counti) = debuline.Substring(ctPos - 1, stRecSize)
+                    PosR.POSRSourceArray(counti) = strPOSHex.Substring(ctPos - 1, stRecSize)
                     counti += 1
                 Next
 
@@ -185,75 +185,75 @@ Public Class FrmMain
                 If PosR.lstSrcTermNums.Count > 0 Then
 
                     Dim posTerm As Integer = 0
-                    Dim sre01T00 As String = String.Empty
+                    Dim strParamRec As String = String.Empty
 
                     For Each item As String In PosR.lstSrcTermNums
                         '001 6 02 Read Terminal Parameter 1
 
-                        sre01T00 = PosR.StrToHex("001602        " + item.Substring(1, 2))
+                        strParamRec = PosR.StrToHex("001602        " + item.Substring(1, 2))
 
                         ' Array.Find returns the first record with this prefix, or Nothing if none
                         ' exists, so at most one record per parameter is taken.
-                        sre01T00 = Array.Find(PosR.POSRSourceArray, Function(s) s.StartsWith(sre01T00))
+                        strParamRec = Array.Find(PosR.POSRSourceArray, Function(s) s.StartsWith(strParamRec))
 
-                        If Not sre01T00 Is Nothing Then
+                        If Not strParamRec Is Nothing Then
 
                             ' FindIndex matches the whole text. If two records are byte-for-byte
                             ' identical, the first one's number is used.
-                            posTerm = Array.FindIndex(PosR.POSRSourceArray, Function(s) s = sre01T00)
-                            PosR.lstSrcTerm.Add(sre01T00 + "," + CStr(posTerm + 1))
+                            posTerm = Array.FindIndex(PosR.POSRSourceArray, Function(s) s = strParamRec)
+                            PosR.lstSrcTerm.Add(strParamRec + "," + CStr(posTerm + 1))
 
                         End If
 
                         '001 6 04 Read Terminal Parameter 3
 
-                        sre01T00 = PosR.StrToHex("001604        " + item.Substring(1, 2))
+                        strParamRec = PosR.StrToHex("001604        " + item.Substring(1, 2))
 
-                        sre01T00 = Array.Find(PosR.POSRSourceArray, Function(s) s.StartsWith(sre01T00))
+                        strParamRec = Array.Find(PosR.POSRSourceArray, Function(s) s.StartsWith(strParamRec))
 
-                        If Not sre01T00 Is Nothing Then
+                        If Not strParamRec Is Nothing Then
 
-                            posTerm = Array.FindIndex(PosR.POSRSourceArray, Function(s) s = sre01T00)
-                            PosR.lstSrcTerm.Add(sre01T00 + "," + CStr(posTerm + 1))
+                            posTerm = Array.FindIndex(PosR.POSRSourceArray, Function(s) s = strParamRec)
+                            PosR.lstSrcTerm.Add(strParamRec + "," + CStr(posTerm + 1))
 
                         End If
 
                         '001 6 06 Read Terminal Paramater 5
 
-                        sre01T00 = PosR.StrToHex("001606        " + item.Substring(1, 2))
+                        strParamRec = PosR.StrToHex("001606        " + item.Substring(1, 2))
 
-                        sre01T00 = Array.Find(PosR.POSRSourceArray, Function(s) s.StartsWith(sre01T00))
+                        strParamRec = Array.Find(PosR.POSRSourceArray, Function(s) s.StartsWith(strParamRec))
 
-                        If Not sre01T00 Is Nothing Then
+                        If Not strParamRec Is Nothing Then
 
-                            posTerm = Array.FindIndex(PosR.POSRSourceArray, Function(s) s = sre01T00)
-                            PosR.lstSrcTerm.Add(sre01T00 + "," + CStr(posTerm + 1))
+                            posTerm = Array.FindIndex(PosR.POSRSourceArray, Function(s) s = strParamRec)
+                            PosR.lstSrcTerm.Add(strParamRec + "," + CStr(posTerm + 1))
 
                         End If
 
                         '001 6 07 Read Terminal Parameter 6
 
-                        sre01T00 = PosR.StrToHex("001607        " + item.Substring(1, 2))
+                        strParamRec = PosR.StrToHex("001607        " + item.Substring(1, 2))
 
-                        sre01T00 = Array.Find(PosR.POSRSourceArray, Function(s) s.StartsWith(sre01T00))
+                        strParamRec = Array.Find(PosR.POSRSourceArray, Function(s) s.StartsWith(strParamRec))
 
-                        If Not sre01T00 Is Nothing Then
+                        If Not strParamRec Is Nothing Then
 
-                            posTerm = Array.FindIndex(PosR.POSRSourceArray, Function(s) s = sre01T00)
-                            PosR.lstSrcTerm.Add(sre01T00 + "," + CStr(posTerm + 1))
+                            posTerm = Array.FindIndex(PosR.POSRSourceArray, Function(s) s = strParamRec)
+                            PosR.lstSrcTerm.Add(strParamRec + "," + CStr(posTerm + 1))
 
                         End If
 
                         '001 6 08 Read Terminal Parameter 7
 
-                        sre01T00 = PosR.StrToHex("001608        " + item.Substring(1, 2))
+                        strParamRec = PosR.StrToHex("001608        " + item.Substring(1, 2))
 
-                        sre01T00 = Array.Find(PosR.POSRSourceArray, Function(s) s.StartsWith(sre01T00))
+                        strParamRec = Array.Find(PosR.POSRSourceArray, Function(s) s.StartsWith(strParamRec))
 
-                        If Not sre01T00 Is Nothing Then
+                        If Not strParamRec Is Nothing Then
 
-                            posTerm = Array.FindIndex(PosR.POSRSourceArray, Function(s) s = sre01T00)
-                            PosR.lstSrcTerm.Add(sre01T00 + "," + CStr(posTerm + 1))
+                            posTerm = Array.FindIndex(PosR.POSRSourceArray, Function(s) s = strParamRec)
+                            PosR.lstSrcTerm.Add(strParamRec + "," + CStr(posTerm + 1))
 
                         End If
 
@@ -337,15 +337,15 @@ Public Class FrmMain
             Try
                 Dim strPOSline As String = ""
 
-                Dim debuline As String = String.Join(strPOSline, File.ReadAllBytes(strPOS).Select(Function(b) b.ToString("X2")).ToArray())
+                Dim strPOSHex As String = String.Join(strPOSline, File.ReadAllBytes(strPOS).Select(Function(b) b.ToString("X2")).ToArray())
 
                 Dim stRecSize As Integer = 512
                 Dim counti As Integer
 
-                ReDim PosR.POSRDestinArray((Len(debuline) - 1) \ stRecSize)
+                ReDim PosR.POSRDestinArray((Len(strPOSHex) - 1) \ stRecSize)
 
-                For ctPos As Integer = 1 To Len(debuline) Step stRecSize
-                    PosR.POSRDestinArray(counti) = debuline.Substring(ctPos - 1, stRecSize)
+                For ctPos As Integer = 1 To Len(strPOSHex) Step stRecSize
+                    PosR.POSRDestinArray(counti) = strPOSHex.Substring(ctPos - 1, stRecSize)
                     counti += 1
                 Next
 
@@ -405,73 +405,73 @@ Public Class FrmMain
                 If PosR.lstDesTermNums.Count > 0 Then
 
                     Dim posTerm As Integer = 0
-                    Dim sre01T00 As String = String.Empty
+                    Dim strParamRec As String = String.Empty
 
 
                     For Each item As String In PosR.lstDesTermNums
 
                         '001 6 02 Read Terminal Parameter 1
 
-                        sre01T00 = PosR.StrToHex("001602        " + item.Substring(1, 2))
+                        strParamRec = PosR.StrToHex("001602        " + item.Substring(1, 2))
 
-                        sre01T00 = Array.Find(PosR.POSRDestinArray, Function(s) s.StartsWith(sre01T00))
+                        strParamRec = Array.Find(PosR.POSRDestinArray, Function(s) s.StartsWith(strParamRec))
 
-                        If Not sre01T00 Is Nothing Then
+                        If Not strParamRec Is Nothing Then
 
-                            posTerm = Array.FindIndex(PosR.POSRDestinArray, Function(s) s = sre01T00)
-                            PosR.lstDesTerm.Add(sre01T00 + "," + CStr(posTerm + 1))
+                            posTerm = Array.FindIndex(PosR.POSRDestinArray, Function(s) s = strParamRec)
+                            PosR.lstDesTerm.Add(strParamRec + "," + CStr(posTerm + 1))
 
                         End If
 
                         '001 6 04 Read Terminal Parameter 3
 
-                        sre01T00 = PosR.StrToHex("001604        " + item.Substring(1, 2))
+                        strParamRec = PosR.StrToHex("001604        " + item.Substring(1, 2))
 
-                        sre01T00 = Array.Find(PosR.POSRDestinArray, Function(s) s.StartsWith(sre01T00))
+                        strParamRec = Array.Find(PosR.POSRDestinArray, Function(s) s.StartsWith(strParamRec))
 
-                        If Not sre01T00 Is Nothing Then
+                        If Not strParamRec Is Nothing Then
 
-                            posTerm = Array.FindIndex(PosR.POSRDestinArray, Function(s) s = sre01T00)
-                            PosR.lstDesTerm.Add(sre01T00 + "," + CStr(posTerm + 1))
+                            posTerm = Array.FindIndex(PosR.POSRDestinArray, Function(s) s = strParamRec)
+                            PosR.lstDesTerm.Add(strParamRec + "," + CStr(posTerm + 1))
 
                         End If
 
                         '001 6 06 Read Terminal Paramater 5
 
-                        sre01T00 = PosR.StrToHex("001606        " + item.Substring(1, 2))
+                        strParamRec = PosR.StrToHex("001606        " + item.Substring(1, 2))
 
-                        sre01T00 = Array.Find(PosR.POSRDestinArray, Function(s) s.StartsWith(sre01T00))
+                        strParamRec = Array.Find(PosR.POSRDestinArray, Function(s) s.StartsWith(strParamRec))
 
-                        If Not sre01T00 Is Nothing Then
+                        If Not strParamRec Is Nothing Then
 
-                            posTerm = Array.FindIndex(PosR.POSRDestinArray, Function(s) s = sre01T00)
-                            PosR.lstDesTerm.Add(sre01T00 + "," + CStr(posTerm + 1))
+                            posTerm = Array.FindIndex(PosR.POSRDestinArray, Function(s) s = strParamRec)
+                            PosR.lstDesTerm.Add(strParamRec + "," + CStr(posTerm + 1))
 
                         End If
 
                         '001 6 07 Read Terminal Parameter 6
 
-                        sre01T00 = PosR.StrToHex("001607        " + item.Substring(1, 2))
+                        strParamRec = PosR.StrToHex("001607        " + item.Substring(1, 2))
 
-                        sre01T00 = Array.Find(PosR.POSRDestinArray, Function(s) s.StartsWith(sre01T00))
+                        strParamRec = Array.Find(PosR.POSRDestinArray, Function(s) s.StartsWith(strParamRec))
 
-                        If Not sre01T00 Is Nothing Then
+                        If Not strParamRec Is Nothing Then
 
-                            posTerm = Array.FindIndex(PosR.POSRDestinArray, Function(s) s = sre01T00)
-                            PosR.lstDesTerm.Add(sre01T00 + "," + CStr(posTerm + 1))
+                            posTerm = Array.FindIndex(PosR.POSRDestinArray, Function(s) s = strParamRec)
+                            PosR.lstDesTerm.Add(strParamRec + "," + CStr(posTerm + 1))
 
                         End If
 
                         '001 6 08 Read Terminal Parameter 7
 
-                        sre01T00 = PosR.StrToHex("001608        " + item.Substring(1, 2))
+                        strParamRec = PosR.StrToHex("001608        " + item.Substring(1, 2))
 
-                        sre01T00 = Array.Find(PosR.POSRDestinArray, Function(s) s.StartsWith(sre01T00))
+                        strParamRec = Array.Find(PosR.POSRDestinArray, Function(s) s.StartsWith(strParamRec))
 
-                        If Not sre01T00 Is Nothing Then
+                        If Not strParamRec Is Nothing Then
 
-                            posTerm = Array.FindIndex(PosR.POSRDestinArray, Function(s) s = sre01T00)
-                            PosR.lstDesTerm.Add(sre01T00 + "," + CStr(posTerm + 1))
+                            posTerm = Array.FindIndex(PosR.POSRDestinArray, Function(s) s = strParamRec)
+                            PosR.lstDesTerm.Add(strParamRec + "," + CStr(posTerm + 1))
 
                         End If
 
@@ -617,41 +617,41 @@ Public Class FrmMain
             If cargue = "2" Or cargue = "4" Then
                 Exit Sub
             End If
-            Dim emp As Data.DataRow = PosR.dtPOSSourceTab.NewRow
-            emp.Item("Tab") = PosR.HexToStr(PosR.LeerPOStringHex(strP, 3, 5))
-            emp.Item("Rec") = rec
-            PosR.dtPOSSourceTab.Rows.Add(emp)
+            Dim tab As Data.DataRow = PosR.dtPOSSourceTab.NewRow
+            tab.Item("Tab") = PosR.HexToStr(PosR.LeerPOStringHex(strP, 3, 5))
+            tab.Item("Rec") = rec
+            PosR.dtPOSSourceTab.Rows.Add(tab)
         Catch ex As Exception
             MsgBox("CargaSrcTabaTabla - " + ex.Message)
         End Try
     End Sub
     Public Sub CargaSourceSKUaTabla(ByVal strP As String, ByVal rec As String)
         Try
-            Dim emp As Data.DataRow = PosR.dtPOSSourceSKUs.NewRow
-            emp.Item("UPC") = PosR.HexToStr(PosR.LeerPOStringHex(strP, 3, 12))
-            emp.Item("Rec") = rec
-            PosR.dtPOSSourceSKUs.Rows.Add(emp)
+            Dim sku As Data.DataRow = PosR.dtPOSSourceSKUs.NewRow
+            sku.Item("UPC") = PosR.HexToStr(PosR.LeerPOStringHex(strP, 3, 12))
+            sku.Item("Rec") = rec
+            PosR.dtPOSSourceSKUs.Rows.Add(sku)
         Catch ex As Exception
             MsgBox("CargaSrcSKUaTabla - " + ex.Message)
         End Try
     End Sub
     Public Sub CargaSourceHAGCaTabla(ByVal strP As String, ByVal rec As String)
         Try
-            Dim emp As Data.DataRow = PosR.dtPOSSourceHAGC.NewRow
-            emp.Item("Cli") = PosR.HexToStr(PosR.LeerPOStringHex(strP, 3, 4))
-            emp.Item("Rec") = rec
-            PosR.dtPOSSourceHAGC.Rows.Add(emp)
+            Dim cli As Data.DataRow = PosR.dtPOSSourceHAGC.NewRow
+            cli.Item("Cli") = PosR.HexToStr(PosR.LeerPOStringHex(strP, 3, 4))
+            cli.Item("Rec") = rec
+            PosR.dtPOSSourceHAGC.Rows.Add(cli)
         Catch ex As Exception
             MsgBox("CargaSrcHAGCaTabla - " + ex.Message)
         End Try
     End Sub
     Public Sub CargaSourceTermaTabla(ByVal strP As String, ByVal rec As String)
         Try
-            Dim emp As Data.DataRow = PosR.dtPOSSourceTerm.NewRow
-            emp.Item("Term") = PosR.HexToStr(PosR.LeerPOStringHex(strP, 3, 4))
-            emp.Item("Name") = PosR.HexToStr(PosR.LeerPOStringHex(strP, 47, 12))
-            emp.Item("Rec") = rec
-            PosR.dtPOSSourceTerm.Rows.Add(emp)
+            Dim term As Data.DataRow = PosR.dtPOSSourceTerm.NewRow
+            term.Item("Term") = PosR.HexToStr(PosR.LeerPOStringHex(strP, 3, 4))
+            term.Item("Name") = PosR.HexToStr(PosR.LeerPOStringHex(strP, 47, 12))
+            term.Item("Rec") = rec
+            PosR.dtPOSSourceTerm.Rows.Add(term)
         Catch ex As Exception
             MsgBox("CargaSrcTermaTabla - " + ex.Message)
         End Try
@@ -694,41 +694,41 @@ Public Class FrmMain
             If cargue = "2" Or cargue = "4" Then
                 Exit Sub
             End If
-            Dim emp As Data.DataRow = PosR.dtPOSDestTab.NewRow
-            emp.Item("Tab") = PosR.HexToStr(PosR.LeerPOStringHex(strP, 3, 5))
-            emp.Item("Rec") = rec
-            PosR.dtPOSDestTab.Rows.Add(emp)
+            Dim tab As Data.DataRow = PosR.dtPOSDestTab.NewRow
+            tab.Item("Tab") = PosR.HexToStr(PosR.LeerPOStringHex(strP, 3, 5))
+            tab.Item("Rec") = rec
+            PosR.dtPOSDestTab.Rows.Add(tab)
         Catch ex As Exception
             MsgBox("CargaDestTabaTabla - " + ex.Message)
         End Try
     End Sub
     Public Sub CargaDestSKUaTabla(ByVal strP As String, ByVal rec As String)
         Try
-            Dim emp As Data.DataRow = PosR.dtPOSDestSKUs.NewRow
-            emp.Item("UPC") = PosR.HexToStr(PosR.LeerPOStringHex(strP, 3, 12))
-            emp.Item("Rec") = rec
-            PosR.dtPOSDestSKUs.Rows.Add(emp)
+            Dim sku As Data.DataRow = PosR.dtPOSDestSKUs.NewRow
+            sku.Item("UPC") = PosR.HexToStr(PosR.LeerPOStringHex(strP, 3, 12))
+            sku.Item("Rec") = rec
+            PosR.dtPOSDestSKUs.Rows.Add(sku)
         Catch ex As Exception
             MsgBox("CargaDestSKUaTabla - " + ex.Message)
         End Try
     End Sub
     Public Sub CargaDestHAGCaTabla(ByVal strP As String, ByVal rec As String)
         Try
-            Dim emp As Data.DataRow = PosR.dtPOSDestHAGC.NewRow
-            emp.Item("Cli") = PosR.HexToStr(PosR.LeerPOStringHex(strP, 3, 4))
-            emp.Item("Rec") = rec
-            PosR.dtPOSDestHAGC.Rows.Add(emp)
+            Dim cli As Data.DataRow = PosR.dtPOSDestHAGC.NewRow
+            cli.Item("Cli") = PosR.HexToStr(PosR.LeerPOStringHex(strP, 3, 4))
+            cli.Item("Rec") = rec
+            PosR.dtPOSDestHAGC.Rows.Add(cli)
         Catch ex As Exception
             MsgBox("CargaDestHAGCaTabla - " + ex.Message)
         End Try
     End Sub
     Public Sub CargaDestTermaTabla(ByVal strP As String, ByVal rec As String)
         Try
-            Dim emp As Data.DataRow = PosR.dtPOSDestTerm.NewRow
-            emp.Item("Term") = PosR.HexToStr(PosR.LeerPOStringHex(strP, 3, 4))
-            emp.Item("Name") = PosR.HexToStr(PosR.LeerPOStringHex(strP, 47, 12))
-            emp.Item("Rec") = rec
-            PosR.dtPOSDestTerm.Rows.Add(emp)
+            Dim term As Data.DataRow = PosR.dtPOSDestTerm.NewRow
+            term.Item("Term") = PosR.HexToStr(PosR.LeerPOStringHex(strP, 3, 4))
+            term.Item("Name") = PosR.HexToStr(PosR.LeerPOStringHex(strP, 47, 12))
+            term.Item("Rec") = rec
+            PosR.dtPOSDestTerm.Rows.Add(term)
         Catch ex As Exception
             MsgBox("CargaDestTermaTabla - " + ex.Message)
         End Try
@@ -784,7 +784,7 @@ Public Class FrmMain
     End Sub
 
     'Se copia el archivo destino a la carpeta backup y se le crea una copia con .xxx antes de iniciar cualquier proceso.
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnMerge.Click
+    Private Sub BtnMerge_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnMerge.Click
         'Fail Safe
         MoveRecs()
 

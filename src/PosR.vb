@@ -43,7 +43,7 @@ Module PosR
     ''' <summary>
     ''' Shared read buffer for get1stEmptyRec, overwritten on every FileGet.
     ''' </summary>
-    Public strGet As New dataPOS
+    Public recGet As New dataPOS
 
     Structure dataPOS
         ''' <summary>
@@ -444,21 +444,21 @@ Module PosR
     ''' </summary>
     Function get1stEmptyRec(ByVal strFilePath As String)
         Dim strRecHex As String = String.Empty
-        Dim strCompiledHex As String = String.Empty
+        Dim strCompiledBin As String = String.Empty
         Dim intcounter = 0
         Try
             ' File number 2 and record length 256 are fixed. If number 2 is already open, FileOpen
             ' throws and -2 comes back.
             FileOpen(2, strFilePath, OpenMode.Random, OpenAccess.Default, OpenShare.Default, 256)
             For i As Integer = 2 To 17
-                FileGet(2, strGet, i)
-                strRecHex = BytesToString(strGet.POSbytes)
+                FileGet(2, recGet, i)
+                strRecHex = BytesToString(recGet.POSbytes)
                 ' Bits are concatenated in record order, so index n lies in record 2 + n \ 2048 at
                 ' bit n Mod 2048.
-                strCompiledHex = strCompiledHex & hex256StrtoBinStr(strRecHex)
+                strCompiledBin = strCompiledBin & hex256StrtoBinStr(strRecHex)
             Next
             FileClose(2)
-            intcounter = strCompiledHex.IndexOf("0")
+            intcounter = strCompiledBin.IndexOf("0")
             Return intcounter
         Catch
             FileClose(2)
@@ -497,7 +497,7 @@ Module PosR
         Dim recPOS As New dataPOS
         Dim strRecHex As String = String.Empty
         Dim reg As Integer = 2
-        Dim intHypothys As Integer = 0
+        Dim intCount As Integer = 0
         Try
             If Not File.Exists(strPosFilePath) Then
                 Return 0
@@ -506,17 +506,17 @@ Module PosR
             While reg < 18
                 FileGet(1, recPOS, reg)
                 strRecHex = BytesToString(recPOS.POSbytes)
-                intHypothys += countStrOnes(strRecHex)
+                intCount += countStrOnes(strRecHex)
                 reg += 1
             End While
         Catch ex As Exception
-            intHypothys = 0
+            intCount = 0
         Finally
             FileClose(1)
 
         End Try
 
-        Return intHypothys
+        Return intCount
 
     End Function
 
