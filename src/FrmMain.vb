@@ -109,10 +109,9 @@ Public Class FrmMain
 
         If File.Exists(strPOS) Then
             Try
-                Dim strPOSline As String = ""
                 ' Each byte becomes two uppercase hex digits with no separator. For example, bytes
                 ' 0A FF become "0AFF", so 512 characters hold one 256-byte record.
-                Dim strPOSHex As String = String.Join(strPOSline, File.ReadAllBytes(strPOS).Select(Function(b) b.ToString("X2")).ToArray())
+                Dim strPOSHex As String = String.Join("", File.ReadAllBytes(strPOS).Select(Function(b) b.ToString("X2")).ToArray())
 
                 Dim stRecSize As Integer = 512
                 Dim counti As Integer
@@ -263,7 +262,6 @@ Public Class FrmMain
                     Next
                 End If
 
-                PosR.lstSrcTerm = PosR.lstSrcTerm
 
 
                 ' Only kinds with records get an entry. ChkListSource is sorted, so entries show
@@ -335,9 +333,8 @@ Public Class FrmMain
 
         If File.Exists(strPOS) Then
             Try
-                Dim strPOSline As String = ""
 
-                Dim strPOSHex As String = String.Join(strPOSline, File.ReadAllBytes(strPOS).Select(Function(b) b.ToString("X2")).ToArray())
+                Dim strPOSHex As String = String.Join("", File.ReadAllBytes(strPOS).Select(Function(b) b.ToString("X2")).ToArray())
 
                 Dim stRecSize As Integer = 512
                 Dim counti As Integer
@@ -551,7 +548,7 @@ Public Class FrmMain
         DGVSourcePlus.DataSource = Nothing
 
         If dt.Rows.Count > 0 Then
-            dt.DefaultView.Sort = dt.Columns(0).ColumnName.ToString + " ASC"
+            dt.DefaultView.Sort = dt.Columns(0).ColumnName + " ASC"
             dt = dt.DefaultView.ToTable
         End If
 
@@ -565,7 +562,7 @@ Public Class FrmMain
         DGVDestPlus.DataSource = Nothing
 
         If dt.Rows.Count > 0 Then
-            dt.DefaultView.Sort = dt.Columns(0).ColumnName.ToString + " ASC"
+            dt.DefaultView.Sort = dt.Columns(0).ColumnName + " ASC"
             dt = dt.DefaultView.ToTable
         End If
 
@@ -889,7 +886,6 @@ Public Class FrmMain
     ''' and writing it back to its own record number. For example, "18AB…" becomes "00AB…".
     ''' </summary>
     Public Function DeleteRecs(ByVal lstR As List(Of String)) As Boolean
-        Dim strReciver As String = String.Empty
         Dim destRec As Integer = 0
         Dim arrByte As Byte()
 
@@ -934,7 +930,6 @@ Public Class FrmMain
 
         Dim sOutput As String = String.Empty
         Dim sErr As String = String.Empty
-        Dim tempFile As String = String.Empty
 
         Try
             'SNCd
@@ -960,10 +955,8 @@ Public Class FrmMain
             File.Copy(CurDir() + "\SNCUT2.exe", strPathDestFiles + "\SNCUT2.exe", True)
             File.Copy(CurDir() + "\SNC.cmd", strPathDestFiles + "\SNC.cmd", True)
 
-            Dim strPara As String = String.Empty
             Dim varProcess As New Process
-            strPara = String.Empty
-            varProcess.StartInfo.Arguments = strPara
+            varProcess.StartInfo.Arguments = String.Empty
             varProcess.StartInfo.WindowStyle = ProcessWindowStyle.Minimized
             varProcess.StartInfo.RedirectStandardOutput = True
             varProcess.StartInfo.RedirectStandardError = True
@@ -1079,7 +1072,6 @@ Public Class FrmMain
     ''' record.
     ''' </summary>
     Public Function MergeRecs(ByVal lstR As List(Of String)) As Boolean
-        Dim strReciver As String = String.Empty
         Dim arrByte As Byte()
 
         MergeRecs = False
@@ -1120,7 +1112,7 @@ Public Class FrmMain
         Try
             ' Each value must be a byte array. Any other kind throws, and the outer Catch ends
             ' extraction for the remaining resources.
-            For Each resEntry As DictionaryEntry In My.Resources.ResourceManager.GetResourceSet(System.Globalization.CultureInfo.CurrentCulture, True, True).OfType(Of Object)()
+            For Each resEntry As DictionaryEntry In My.Resources.ResourceManager.GetResourceSet(System.Globalization.CultureInfo.CurrentCulture, True, True)
                 If Not File.Exists(CurDir() + "\" + resEntry.Key.ToString.Replace("_", "")) Then
                     File.WriteAllBytes(CurDir() + "\" + resEntry.Key.ToString.Replace("_", ""), resEntry.Value)
                 End If

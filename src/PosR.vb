@@ -220,7 +220,7 @@ Module PosR
             While Data.Length > 0
                 ' Asc returns the ANSI code. Values below 16 get a leading zero, so each character
                 ' takes two digits.
-                texto2 = Hex(Asc(Data.Substring(0, 1).ToString()))
+                texto2 = Hex(Asc(Data.Substring(0, 1)))
                 Data = Data.Substring(1)
                 If texto2.Length < 2 Then
                     texto1 = texto1 & "0" + texto2
@@ -265,7 +265,6 @@ Module PosR
                 vRet = CLng(Val("&H" & vRet)).ToString()
             Else
                 Try
-                    vRet = Reverse(value)
                     value = value.PadRight(8, "0")
                     vRet = ReverseBytes(Convert.ToUInt32(value, 16))
                 Catch ex As Exception
@@ -327,9 +326,9 @@ Module PosR
     Function DecToHexPos(ByVal value As String)
         Try
             If value < 0 Then
-                Dim shortvalue As New Short
-                Dim highByte As New Byte
-                Dim lowByte As New Byte
+                Dim shortvalue As Short
+                Dim highByte As Byte
+                Dim lowByte As Byte
                 shortvalue = value
                 highByte = (shortvalue >> 8) And &HFF
                 lowByte = shortvalue And &HFF
@@ -384,10 +383,7 @@ Module PosR
 
         Dim strTemp As String
         strTemp = str
-        Dim mylen As New Integer
-        mylen = len
-
-        Select Case mylen
+        Select Case len
             Case 1
                 strInsert = strInsert.PadRight(2, "0")
             Case 2
@@ -407,8 +403,6 @@ Module PosR
         ' If strInsert is longer than len * 2 characters, the string grows and later fields shift.
         strTemp = strTemp.Remove(pos, len)
         strTemp = strTemp.Insert(pos, strInsert)
-
-        Dim total = strTemp.Length
 
         Return strTemp
 
